@@ -238,7 +238,7 @@ Public Class Sprite
         Me.setSpeed(sprite.intInterval)
 
         'ステータスを初期値に戻す
-        intPattern = 0
+        intPattern = 1
 
         '画像サイズ変更
         Dim stream As IO.FileStream
