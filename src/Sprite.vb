@@ -221,6 +221,13 @@ Public Class Sprite
         Me.tmrMove.Interval = 512
     End Sub
 
+    Private Sub Speed_Input() Handles speedInput.Click
+        Dim speed As Integer
+        If Integer.TryParse(InputBox("間隔（ミリ秒）", "速さ", Me.tmrMove.Interval), speed) AndAlso speed > 0 Then
+            setSpeed(speed)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Timer.Interval must be above zero, or it throws.
     ''' </summary>

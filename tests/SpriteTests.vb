@@ -53,4 +53,17 @@ Public Class SpriteTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub SpeedInputSetsIntervalFromAWholeNumberAboveZero()
+        Dim sp As New Sprite()
+        For Each typed In {"100", "", "0"}
+            Answer(Sub(dialog)
+                       dialog.Controls.OfType(Of TextBox).First().Text = typed
+                       Press(dialog, "OK")
+                   End Sub)
+            sp.speedInput.PerformClick()
+            Assert.Equal(100, sp.tmrMove.Interval)
+        Next
+    End Sub
+
 End Class
