@@ -240,7 +240,7 @@ Public Class Sprite
         Dim settingDialog As New Setting
         'スプライトの設定（中身はコピーしない)
 
-        sprite = Setting.ShowSettings(sprite)
+        sprite = Setting.ShowSettings(getSettings())
 
         Me.setSpeed(sprite.intInterval)
 

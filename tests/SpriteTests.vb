@@ -11,7 +11,7 @@ Public Class SpriteTests
                    Assert.Equal({"元画像", "四角", "十字", "リング"}, setting.cmbDirection.Items.Cast(Of String))
                    Assert.Equal(1, setting.cmbDirection.SelectedIndex)
                    Assert.Equal(0, setting.cmbZoom.SelectedIndex)
-                   Assert.Equal(256D, setting.numInterval.Value)
+                   Assert.Equal(250D, setting.numInterval.Value)
                    Assert.False(setting.GroupBox1.Visible)
                    setting.cmbDirection.SelectedIndex = 3
                    setting.cmbZoom.SelectedIndex = 1
@@ -24,13 +24,16 @@ Public Class SpriteTests
         Assert.Equal(New Size(48, 48), sp.output.Size)
         Assert.Equal(0, sp.output.GetPixel(24, 24).ToArgb())
 
-        ' キャンセル changes nothing.
+        ' The dialog shows the speed chosen in the menu, and キャンセル changes nothing.
+        sp.speedLow.PerformClick()
         Answer(Sub(dialog)
+                   Assert.Equal(512D, DirectCast(dialog, Setting).numInterval.Value)
                    DirectCast(dialog, Setting).cmbZoom.SelectedIndex = 0
                    Press(dialog, "キャンセル")
                End Sub)
         sp.Settings()
         Assert.Equal(2, sp.sprite.intZoom)
+        Assert.Equal(512, sp.tmrMove.Interval)
     End Sub
 
     <Fact>
