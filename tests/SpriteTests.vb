@@ -57,6 +57,22 @@ Public Class SpriteTests
     End Sub
 
     <Fact>
+    Public Sub SpriteReloadsItsFileWhenItChangesOnDisk()
+        Dim sp As New MapSprite()
+        sp.sprite.intPatternMode = 0
+        Dim path = AutotileFile()
+        sp.init(path, Point.Empty)
+        sp.reload()
+        Assert.Equal(New Size(8, 40), sp.output.Size)
+
+        IO.File.Copy(CharaFile(), path, True)
+        IO.File.SetLastWriteTime(path, Date.Now.AddMinutes(1))
+        sp.reload()
+        ' 48 x 32 gives chips of 32 \ 5 = 6 pixels.
+        Assert.Equal(New Size(6, 30), sp.output.Size)
+    End Sub
+
+    <Fact>
     Public Sub SpeedInputSetsIntervalFromAWholeNumberAboveZero()
         Dim sp As New Sprite()
         For Each typed In {"100", "", "0"}
