@@ -156,8 +156,13 @@ Friend Class CharaSprite
         '終了処理
         g.Dispose()
         preG.Dispose()
+        preBitmap.Dispose()
 
+        Dim oldOutput As Bitmap = Me.output
         Me.output = output
+        If oldOutput IsNot Nothing Then
+            oldOutput.Dispose()
+        End If
     End Sub
 
     Public Sub getDirection()

@@ -61,19 +61,28 @@ Public Class Sprite
                 ' curDate moves on before the read, but needLoad stays True if the read fails, so
                 ' the next tick tries again.
                 curDate = fi
-                Dim stream As IO.FileStream
+                Dim stream As IO.FileStream = Nothing
                 Try
                     stream = New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
                     ' Only the size is taken here; the bitmap kept for drawing is loaded
                     ' separately by CreateImage.
-                    setSize(Image.FromStream(stream).Width, Image.FromStream(stream).Height)
+                    Using size As Image = Image.FromStream(stream)
+                        setSize(size.Width, size.Height)
+                    End Using
                 Catch ex As Exception
+                    If stream IsNot Nothing Then
+                        stream.Close()
+                    End If
                     Return
                 End Try
                 If stream IsNot Nothing Then
                     stream.Close()
                 End If
+                Dim oldImg As Bitmap = img
                 img = CreateImage(strImgPath)
+                If oldImg IsNot Nothing Then
+                    oldImg.Dispose()
+                End If
             End If
         Catch ex As Exception
             Return
@@ -107,9 +116,14 @@ Public Class Sprite
     Public Shared Function CreateImage(filename As String) As Image
 
         ' Throws if the file cannot be opened or decoded; reload's outer Catch absorbs that.
-        Dim stream As New FileStream(filename, FileMode.Open, FileAccess.Read)
-        Dim img As Image = Image.FromStream(stream)
-        stream.Close()
+        ' GDI+ needs the stream for as long as a loaded image lives, so a copy is kept and the
+        ' file is left free to change.
+        Dim img As Image
+        Using stream As New FileStream(filename, FileMode.Open, FileAccess.Read)
+            Using loaded As Image = Image.FromStream(stream)
+                img = New Bitmap(loaded)
+            End Using
+        End Using
 
         Return img
     End Function
@@ -248,11 +262,16 @@ Public Class Sprite
         intPattern = 1
 
         '画像サイズ変更
-        Dim stream As IO.FileStream
+        Dim stream As IO.FileStream = Nothing
         Try
             stream = New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
-            setSize(Image.FromStream(stream).Width, Image.FromStream(stream).Height)
+            Using size As Image = Image.FromStream(stream)
+                setSize(size.Width, size.Height)
+            End Using
         Catch ex As Exception
+            If stream IsNot Nothing Then
+                stream.Close()
+            End If
             Return
         End Try
         If stream IsNot Nothing Then

@@ -54,6 +54,10 @@ Public Class SpriteTests
             ' The cell above the centre shows the walking frame.
             Assert.Equal(ColumnColor(column), sp.output.GetPixel(12, 4).ToArgb())
         Next
+        ' Each frame releases the one shown before it.
+        Dim shown = sp.output
+        sp.reload()
+        Assert.Throws(Of ArgumentException)(Function() shown.Width)
     End Sub
 
     <Fact>
@@ -64,6 +68,9 @@ Public Class SpriteTests
         sp.init(path, Point.Empty)
         sp.reload()
         Assert.Equal(New Size(8, 40), sp.output.Size)
+        Dim shown = sp.output
+        sp.reload()
+        Assert.Throws(Of ArgumentException)(Function() shown.Width)
 
         IO.File.Copy(CharaFile(), path, True)
         IO.File.SetLastWriteTime(path, Date.Now.AddMinutes(1))
