@@ -158,11 +158,7 @@ Friend Class CharaSprite
         preG.Dispose()
         preBitmap.Dispose()
 
-        Dim oldOutput As Bitmap = Me.output
         Me.output = output
-        If oldOutput IsNot Nothing Then
-            oldOutput.Dispose()
-        End If
     End Sub
 
     Public Sub getDirection()

@@ -61,11 +61,7 @@ Friend Class MapSprite
         End Using
         preBitmap.Dispose()
 
-        Dim oldOutput As Bitmap = Me.output
         Me.output = output
-        If oldOutput IsNot Nothing Then
-            oldOutput.Dispose()
-        End If
     End Sub
 
     ''' <summary>

@@ -88,8 +88,12 @@ Public Class Sprite
             Return
         End Try
 
-        ' draw runs on every tick, not only after a reload.
+        ' draw runs on every tick, not only after a reload; the frame it replaces is released.
+        Dim oldOutput As Bitmap = output
         draw()
+        If oldOutput IsNot Nothing Then
+            oldOutput.Dispose()
+        End If
 
         needLoad = False
     End Sub
