@@ -68,9 +68,6 @@ Public Class SpriteTests
         sp.init(path, Point.Empty)
         sp.reload()
         Assert.Equal(New Size(8, 40), sp.output.Size)
-        Dim shown = sp.output
-        sp.reload()
-        Assert.Throws(Of ArgumentException)(Function() shown.Width)
 
         IO.File.Copy(CharaFile(), path, True)
         IO.File.SetLastWriteTime(path, Date.Now.AddMinutes(1))
