@@ -132,10 +132,10 @@ Public Class Sprite
         Return img
     End Function
 
-#Region "グッズ上でのイベント"
+#Region "スプライト上でのイベント"
 
     Private mousePoint As Point
-    Private Sub Form1_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub Sprite_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
 
         ' Ticks are paused while the mouse is held, and MouseUp turns them back on.
         tmrMove.Enabled = False
@@ -152,7 +152,7 @@ Public Class Sprite
         End If
     End Sub
 
-    Private Sub Form1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub Sprite_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
 
         If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
 
@@ -172,10 +172,7 @@ Public Class Sprite
 
     End Sub
 
-    ''' <summary>
-    ''' Despite its name, this handles MouseUp.
-    ''' </summary>
-    Private Sub Form1_MouseLeave(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub Sprite_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         'ゴミが残らないよう再描画する
         Form1.redraw()
         Me.Image = Nothing
