@@ -33,7 +33,7 @@ Public Class Sprite
         Me.SetStyle(ControlStyles.SupportsTransparentBackColor, True)
         Me.BackColor = Color.Transparent
 
-        Me.strImgPath = (strImgPath)
+        Me.strImgPath = strImgPath
         Me.AllowDrop = True
 
         ' Width / 2 gives a Double that is rounded on assignment, so the control is centred on
@@ -47,20 +47,20 @@ Public Class Sprite
 
     Public Sub reload()
         Try
-            Dim fi As DateTime = IO.File.GetLastWriteTime(Me.strImgPath)
+            Dim lastWrite As DateTime = IO.File.GetLastWriteTime(Me.strImgPath)
             If curDate Is Nothing Then
                 needLoad = True
             End If
             ' A comparison with Nothing gives Nothing, which If treats as False, so the check
             ' above is what catches the first call.
-            If curDate <> fi Then
+            If curDate <> lastWrite Then
                 needLoad = True
             End If
 
             If needLoad Then
                 ' curDate moves on before the read, but needLoad stays True if the read fails, so
                 ' the next tick tries again.
-                curDate = fi
+                curDate = lastWrite
                 Dim stream As IO.FileStream = Nothing
                 Try
                     stream = New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
@@ -252,7 +252,6 @@ Public Class Sprite
 
     Public Sub Settings() Handles itemSettings.Click
 
-        Dim settingDialog As New Setting
         'スプライトの設定（中身はコピーしない)
 
         sprite = Setting.ShowSettings(getSettings())
@@ -286,7 +285,7 @@ Public Class Sprite
     End Sub
 
     Protected Sub Remove() Handles itemRemove.Click
-        Dim result As Long = MsgBox("本当に削除しますか？", MsgBoxStyle.YesNo, "スプライトの削除")
+        Dim result As MsgBoxResult = MsgBox("本当に削除しますか？", MsgBoxStyle.YesNo, "スプライトの削除")
         If result = vbYes Then
             'タイマ廃止
             Me.tmrMove.Enabled = False
