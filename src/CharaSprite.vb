@@ -22,7 +22,7 @@ Friend Class CharaSprite
         Me.Height = Me.height_notZoom * Me.sprite.intZoom
 
         ' Each draw advances the walking frame and the facing once before painting.
-        getDirection()
+        nextFrame()
 
         Dim preBitmap As New Bitmap(width_notZoom, height_notZoom)
         Dim preG As Graphics = Graphics.FromImage(preBitmap)
@@ -33,14 +33,14 @@ Friend Class CharaSprite
         g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
 
 
-        '元画像音待機中
-        Dim isHold As Integer
+        '元画像の待機中
+        Dim taikiWidth As Integer
         If Me.intTaiki = 0 Then
-            isHold = 0
+            taikiWidth = 0
         Else
             ' When idle frames are shown, their 3x3 grid fills the left half and the walking grid
             ' is shifted right by three cells.
-            isHold = comaWidth * 3
+            taikiWidth = comaWidth * 3
         End If
 
         '直立
@@ -128,7 +128,7 @@ Friend Class CharaSprite
             End If
 
             Dim cutInfo As New Rectangle(basePoint + intPattern * Me.comaWidth, (i Mod 4) * Me.comaHeight, Me.comaWidth, Me.comaHeight)
-            Dim drawInfo As New Rectangle(isHold + arrTransTo(i, 0) * Me.comaWidth, arrTransTo(i, 1) * Me.comaHeight, Me.comaWidth, Me.comaHeight)
+            Dim drawInfo As New Rectangle(taikiWidth + arrTransTo(i, 0) * Me.comaWidth, arrTransTo(i, 1) * Me.comaHeight, Me.comaWidth, Me.comaHeight)
             preG.DrawImage(Me.img, drawInfo, cutInfo, GraphicsUnit.Pixel)
         Next
 
@@ -142,7 +142,7 @@ Friend Class CharaSprite
 
         ' The centre shows the middle frame: Floor(3/2) = 1, Floor(5/2) = 2.
         Dim cutInfo_A = New Rectangle(basePoint_A + Math.Floor(Me.intMaxPattern / 2) * Me.comaWidth, (Me.currentDirection Mod 4) * Me.comaHeight, Me.comaWidth, Me.comaHeight)
-        Dim drawInfo_A = New Rectangle(isHold + 1 * Me.comaWidth, 1 * Me.comaHeight, Me.comaWidth, Me.comaHeight)
+        Dim drawInfo_A = New Rectangle(taikiWidth + 1 * Me.comaWidth, 1 * Me.comaHeight, Me.comaWidth, Me.comaHeight)
         preG.DrawImage(Me.img, drawInfo_A, cutInfo_A, GraphicsUnit.Pixel)
 
         preG.Dispose()
@@ -155,13 +155,12 @@ Friend Class CharaSprite
 
         '終了処理
         g.Dispose()
-        preG.Dispose()
         preBitmap.Dispose()
 
         Me.output = output
     End Sub
 
-    Public Sub getDirection()
+    Public Sub nextFrame()
         If Me.sprite.intPatternMode = 0 Then
             Me.intDirection = 4
         Else
