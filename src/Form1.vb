@@ -71,7 +71,7 @@ Public Class Form1
     ''' <summary>
     ''' スプライトをつかんでいる間は描画を止める
     ''' </summary>
-    Public Sub down()
+    Public Sub stopRedraw()
         tmrDraw.Enabled = False
     End Sub
 
@@ -87,7 +87,7 @@ Public Class Form1
     ''' <summary>
     ''' マウスを離したら描画を再開する
     ''' </summary>
-    Public Sub hover()
+    Public Sub startRedraw()
         tmrDraw.Enabled = True
     End Sub
 

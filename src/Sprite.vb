@@ -140,7 +140,7 @@ Public Class Sprite
         ' Ticks are paused while the mouse is held, and MouseUp turns them back on.
         tmrMove.Enabled = False
         Me.BringToFront()
-        Form1.down()
+        Form1.stopRedraw()
 
         If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
 
@@ -176,7 +176,7 @@ Public Class Sprite
         'ゴミが残らないよう再描画する
         Form1.redraw()
         Me.Image = Nothing
-        Form1.hover()
+        Form1.startRedraw()
         tmrMove.Enabled = True
 
     End Sub
