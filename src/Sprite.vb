@@ -61,23 +61,16 @@ Public Class Sprite
                 ' curDate moves on before the read, but needLoad stays True if the read fails, so
                 ' the next tick tries again.
                 curDate = lastWrite
-                Dim stream As IO.FileStream = Nothing
                 Try
-                    stream = New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
                     ' Only the size is taken here; the bitmap kept for drawing is loaded
                     ' separately by CreateImage.
-                    Using size As Image = Image.FromStream(stream)
+                    Using stream As New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read),
+                          size As Image = Image.FromStream(stream)
                         setSize(size.Width, size.Height)
                     End Using
                 Catch ex As Exception
-                    If stream IsNot Nothing Then
-                        stream.Close()
-                    End If
                     Return
                 End Try
-                If stream IsNot Nothing Then
-                    stream.Close()
-                End If
                 Dim oldImg As Bitmap = img
                 img = CreateImage(strImgPath)
                 If oldImg IsNot Nothing Then
@@ -262,21 +255,14 @@ Public Class Sprite
         intPattern = 1
 
         '画像サイズ変更
-        Dim stream As IO.FileStream = Nothing
         Try
-            stream = New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
-            Using size As Image = Image.FromStream(stream)
+            Using stream As New IO.FileStream(Me.strImgPath, IO.FileMode.Open, IO.FileAccess.Read),
+                  size As Image = Image.FromStream(stream)
                 setSize(size.Width, size.Height)
             End Using
         Catch ex As Exception
-            If stream IsNot Nothing Then
-                stream.Close()
-            End If
             Return
         End Try
-        If stream IsNot Nothing Then
-            stream.Close()
-        End If
 
     End Sub
 
